@@ -1,0 +1,14 @@
+# Stand-in database server (PostgreSQL in place of the customer's SQL Server): starts Debian's
+# PostgreSQL cluster when none is online and makes the login role that the component uses.
+# Sourced by stubs/start.sh and tests/run.sh.
+if ! pg_lsclusters -h 2>/dev/null | grep -q online; then
+  pg_ctlcluster $(pg_lsclusters -h | awk 'NR == 1 {print $1, $2}') start
+fi
+su postgres -c "psql -tAc \"select 1 from pg_roles where rolname='oeq'\"" | grep -q 1 ||
+  su postgres -c "psql -qc \"create role oeq login createdb password 'oeq'\""
+if [ -z "$DISPLAY" ]; then
+  Xvfb :99 -screen 0 1920x1080x24 >/dev/null 2>&1 &
+  export DISPLAY=:99
+  sleep 1
+fi
+export MONO_IOMAP=all
