@@ -28,8 +28,8 @@ Module ADHelp
             grid.Dock = DockStyle.Fill
             grid.ReadOnly = True : grid.AllowUserToAddRows = False
             grid.SelectionMode = DataGridViewSelectionMode.FullRowSelect
-            grid.DataSource = dt
             frm.Controls.Add(grid)
+            grid.DataSource = dt
             AddHandler grid.CellDoubleClick, Sub(s, e) If e.RowIndex >= 0 Then frm.DialogResult = DialogResult.OK
             AddHandler frm.KeyDown, Sub(s, e)
                                         If e.KeyCode = Keys.Enter Then frm.DialogResult = DialogResult.OK : e.Handled = True

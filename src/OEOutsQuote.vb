@@ -120,12 +120,12 @@ Public Class OEOutsQuote
         If sReportLimitDays <> 0 Then
             Dim mDateDiff As Integer = 0
             ' The count includes both ends. For a date 10 days back, DateDiff gives 10 and this
-            ' makes it 11, so a limit of 10 rejects it. The picker is then reset to Now minus 10
-            ' days and no query runs.
+            ' makes it 11, so a limit of 10 rejects it. The picker is then reset to Now minus 9
+            ' days, the earliest date the limit accepts, and no query runs.
             mDateDiff = DateDiff(DateInterval.Day, mcalcdate, Now)
             mDateDiff += 1
             If mDateDiff > sReportLimitDays Then
-                mcalcdate = Now.AddDays(sReportLimitDays * (-1))
+                mcalcdate = Now.AddDays((sReportLimitDays - 1) * (-1))
                 MsgBox("Please dont use date beyond { " & Format(mcalcdate, sDTDefaultFMT) & " } ")
                 calcdate.Value = mcalcdate
                 Exit Sub
@@ -134,9 +134,9 @@ Public Class OEOutsQuote
         sbranlist = "" : Dim itm
         For Each itm In BranchList.CheckedItems
             If Len(Trim(sbranlist)) <> 0 Then sbranlist = sbranlist + ","
-            ' Only the first character of "code - desc" is taken as the branch code. For example,
-            ' "3 - Main" gives 3. The codes go unquoted into the IN list, such as "3,5".
-            sbranlist = sbranlist + Microsoft.VisualBasic.Left(UCase(itm.ToString), 1)
+            ' The code before " - " in "code - desc" is taken as the branch code. For example,
+            ' "12 - Harbour" gives 12. The codes go unquoted into the IN list, such as "3,12".
+            sbranlist = sbranlist + Microsoft.VisualBasic.Left(UCase(itm.ToString), InStr(itm.ToString, " - ") - 1)
         Next
         ' Stops before building the query when no branch is checked. With the list hidden for a
         ' single branch, Load has already checked the default branch.
@@ -229,14 +229,14 @@ Public Class OEOutsQuote
             .MultiSelect = True
         End With
         With DataGridView1
-            ' Columns are found by name, so renaming an alias in the query means renaming it here
-            ' too.
+            ' Columns are found by their exact name as the query returns it (lower case), so
+            ' renaming an alias in the query means renaming it here too.
             .Columns("rowid").Width = 35 : .Columns("brancode").Width = 35
-            .Columns("VochType").Width = 35 : .Columns("Vochno").Width = 75
-            .Columns("VochDate").Width = 75 : .Columns("PrtyName").Width = 100
-            .Columns("TranNo").Width = 35
-            .Columns("ItemCode").Width = 70 : .Columns("ItemDesc").Width = 150
-            .Columns("BrandDesc").Width = 50 : .Columns("CateDesc").Width = 50
+            .Columns("vochtype").Width = 35 : .Columns("vochno").Width = 75
+            .Columns("vochdate").Width = 75 : .Columns("prtyname").Width = 100
+            .Columns("tranno").Width = 35
+            .Columns("itemcode").Width = 70 : .Columns("itemdesc").Width = 150
+            .Columns("branddesc").Width = 50 : .Columns("catedesc").Width = 50
             ' MiddleRight also marks a column as numeric for ConvertToHtmlFile, which right-aligns
             ' those cells.
             .Columns("qty").Width = 45 : .Columns("qty").DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
@@ -247,7 +247,7 @@ Public Class OEOutsQuote
             .Columns("staxpct").Width = 45 : .Columns("staxpct").DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
             .Columns("staxamnt").Width = 65 : .Columns("staxamnt").DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
             .Columns("netamnt").Width = 65 : .Columns("netamnt").DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
-            .Columns("PctrCode").Width = 50 : .Columns("PctrDesc").Width = 50
+            .Columns("pctrcode").Width = 50 : .Columns("pctrdesc").Width = 50
         End With
         Me.Cursor = Cursors.Default
         On Error Resume Next
@@ -344,9 +344,9 @@ Public Class OEOutsQuote
         BranchList.ClearSelected()
         For ifx = 0 To BranchList.Items.Count - 1
             BranchList.SelectedItem = ifx
-            ' A branch is compared by the numeric value of its first character against sBranCode.
-            ' Every other branch is unchecked.
-            If Val(Microsoft.VisualBasic.Left(UCase(BranchList.Items(ifx).ToString), 1)) = sBranCode Then
+            ' A branch is compared by the numeric value of its code before " - " against
+            ' sBranCode. Every other branch is unchecked.
+            If Val(Microsoft.VisualBasic.Left(UCase(BranchList.Items(ifx).ToString), InStr(BranchList.Items(ifx).ToString, " - ") - 1)) = sBranCode Then
                 BranchList.SetItemCheckState(ifx, CheckState.Checked)
             Else
                 BranchList.SetItemCheckState(ifx, CheckState.Unchecked)
@@ -455,10 +455,12 @@ Public Class OEOutsQuote
             Next
             sb.Append("</tr>")
         Next
-        ' The cells are placed at fixed positions that follow the query's select list. Total
-        ' quantity sits in cell 12 (Qty) and total amount in cell 19 (NetAmnt). Adding or removing
-        ' a column before them shifts them.
+        ' The cells are placed at fixed positions that follow the query's select list, rowid
+        ' and reference included. Total quantity sits in cell 12 (Qty) and total amount in cell
+        ' 19 (NetAmnt), counting from 0. Adding or removing a column before them shifts them.
         sb.Append("<tr align='center' valign='top'>")
+        sb.Append("<td align='left' valign='top' style='border: solid 1px blue;'>")
+        sb.Append("</td>")
         sb.Append("<td align='right' valign='top' style='border: solid 1px blue;'>")
         sb.Append("</td>")
         sb.Append("<td align='left' valign='top' style='border: solid 1px blue;'>")

@@ -6,9 +6,9 @@ if ! pg_lsclusters -h 2>/dev/null | grep -q online; then
 fi
 su postgres -c "psql -tAc \"select 1 from pg_roles where rolname='oeq'\"" | grep -q 1 ||
   su postgres -c "psql -qc \"create role oeq login createdb password 'oeq'\""
-if [ -z "$DISPLAY" ]; then
-  Xvfb :99 -screen 0 1920x1080x24 >/dev/null 2>&1 &
+if [ -z "${DISPLAY:-}" ]; then
+  [ -e /tmp/.X11-unix/X99 ] || { Xvfb :99 -screen 0 1920x1080x24 >/dev/null 2>&1 & }
+  for i in $(seq 50); do [ -e /tmp/.X11-unix/X99 ] && break; sleep 0.2; done
   export DISPLAY=:99
-  sleep 1
 fi
 export MONO_IOMAP=all

@@ -44,19 +44,15 @@ Module TestDb
         IO.Directory.CreateDirectory(IO.Path.Combine(sStartupPath, "parameters"))
         Return frm
     End Function
-    ''' <summary>
-    ''' Runs act on the first modal window (other than the report form) that opens while run runs,
-    ''' and returns that window's text and message.
-    ''' </summary>
-    Public Function Answer(ByVal run As Action, ByVal act As Action(Of Form)) As String
-        Dim seen As String = Nothing
+    ''' <summary>Runs act on the first modal window that opens while run runs, and returns it.</summary>
+    Public Function Answer(ByVal run As Action, ByVal act As Action(Of Form)) As Form
+        Dim seen As Form = Nothing
         Dim t As New Timer With {.Interval = 150}
         AddHandler t.Tick, Sub()
                                For Each f As Form In Application.OpenForms
                                    If f.Modal AndAlso seen Is Nothing Then
                                        t.Stop()
-                                       Dim fld = f.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
-                                       seen = If(fld IsNot Nothing, fld.GetValue(f), f.Text)
+                                       seen = f
                                        act(f)
                                        Exit For
                                    End If
@@ -67,4 +63,10 @@ Module TestDb
         t.Stop()
         Return seen
     End Function
+    Public Function MessageOf(ByVal box As Form) As String
+        Return box.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(box)
+    End Function
+    Public Sub Dismiss(ByVal f As Form)
+        f.Close()
+    End Sub
 End Module
