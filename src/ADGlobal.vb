@@ -115,7 +115,7 @@ Module ADGlobal
         If Not sDllExist Then Return ""
         Try
             Dim mAsm As System.Reflection.Assembly = System.Reflection.Assembly.LoadFrom(mFile)
-            Dim mInstance As Object = Activator.CreateInstance(mAsm.GetType(UCase(mDLLName & ".MainClass"), True))
+            Dim mInstance As Object = Activator.CreateInstance(mAsm.GetType(mDLLName & ".MainClass", True, True))
             Dim obj As Object = mInstance.callform(mstrPass)
             If mRetType = "FORM" Then obj.ShowDialog()
         Catch ex As Exception

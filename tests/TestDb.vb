@@ -39,7 +39,7 @@ Module TestDb
         Dim block As String = "<CTYPE>PGSQL</CTYPE><CSTR>" & ConnStr & "</CSTR><CID>1</CID><BID>" & branch & "</BID><UID>" & user & "</UID>"
         block &= "<MDES>Outstanding Quotations</MDES><FPAR></FPAR><YID>2026</YID><ACCESS>" & access & "</ACCESS><LINKDOC></LINKDOC>"
         Dim frm As OEOutsQuote = New MainClass().callform(block)
-        sComponentPath = IO.Path.GetDirectoryName(GetType(MainClass).Assembly.Location)
+        sComponentPath = AppDomain.CurrentDomain.BaseDirectory
         sStartupPath = IO.Path.Combine(IO.Path.GetTempPath(), "oeq-test")
         IO.Directory.CreateDirectory(IO.Path.Combine(sStartupPath, "parameters"))
         Return frm
