@@ -72,20 +72,22 @@ Module ADGLLink
         End If
         m_vochtype = Replace(m_vochtype & "", "'", "''")
         m_vochno = Replace(m_vochno & "", "'", "''")
+        ' Transfer rows are written under INT, so INT_ADD and INT_LESS flag the INT rows.
+        Dim mflagtype As String = IIf(m_vochtype = "INT_ADD" Or m_vochtype = "INT_LESS", "INT", m_vochtype)
         ' Cleared so that the guards below start from an empty message.
         mErrMessage = ""
         ' Old entries are flagged first rather than deleted. The new rows can then be inserted
         ' beside them and told apart by iscancel, and the flagged ones are deleted only after
         ' every insert has succeeded.
         mQuery = "update gltran" & sYearTag & " set iscancel=1 "
-        mQuery = mQuery & "Where brancode=" & m_brancode & " and vochtype='" & m_vochtype & "' and vochno='" & m_vochno & "' "
+        mQuery = mQuery & "Where brancode=" & m_brancode & " and vochtype='" & mflagtype & "' and vochno='" & m_vochno & "' "
         mErrMessage = exec_sql(dsnCompType, dsnCompStr, mQuery)
         If Len(Trim(mErrMessage)) <> 0 Then
             MsgBox(mErrMessage & " - " & mQuery)
             Exit Sub
         End If
         mQuery = "update gltranlink" & sYearTag & " set iscancel=1 "
-        mQuery = mQuery & "Where brancode=" & m_brancode & " and vochtype='" & m_vochtype & "' and vochno='" & m_vochno & "' "
+        mQuery = mQuery & "Where brancode=" & m_brancode & " and vochtype='" & mflagtype & "' and vochno='" & m_vochno & "' "
         mErrMessage = exec_sql(dsnCompType, dsnCompStr, mQuery)
         If Len(Trim(mErrMessage)) <> 0 Then
             MsgBox(mErrMessage & " - " & mQuery)
@@ -94,8 +96,9 @@ Module ADGLLink
         If m_vochtype = "INT_ADD" Then
             mremarks = "TO RECORD PURCHASES "
             ' From here on the voucher is read as INT, not as the INT_ADD or INT_LESS passed in.
-            ' This covers the ictran lookup and the closing deletes. No branch of the chain below
-            ' matches INT, so control goes straight on to the deletes.
+            ' This covers the ictran lookup and the closing deletes, which remove the INT rows
+            ' flagged at the start. No branch of the chain below matches INT, so control goes
+            ' straight on to the deletes.
             m_vochtype = "INT"
             mQuery = "Insert Into gltranlink" & sYearTag & "(brancode,vochtype,vochno,vochdate,tranno,"
             mQuery = mQuery & "dracctcode,cracctcode,dramount,cramount,drremarks,crremarks,refno,"
@@ -157,19 +160,20 @@ Module ADGLLink
                     mQuery = mQuery & "iscancel) "
                     ' tranno is the literal 1 for every row written. One row is written per GROUP
                     ' BY group, so a voucher spread over several cost centres gives several rows
-                    ' that all have tranno 1.
+                    ' that all have tranno 1. A summed row names no single item line, so ictranno,
+                    ' item and qty are left 0 and empty.
                     mQuery = mQuery & "select b.brancode,b.vochtype,b.vochno,b.vochdate,1,"
                     ' Each costamnt is turned into a magnitude before summing, so lines of -30 and
                     ' 20 post 50, not -10. DSP and STO debit d.conscode and credit d.purccode.
                     mQuery = mQuery & "d.conscode,d.purccode,abs(sum(abs(b.costamnt))),abs(sum(abs(b.costamnt))),'" & mremarks & "','" & mremarks & "',"
-                    mQuery = mQuery & "a.refno,b.tranno,b.itemcode,c.itemdesc,b.qty,b.pctrcode,b.pctrdesc,0 "
+                    mQuery = mQuery & "a.refno,0,'','',0,b.pctrcode,b.pctrdesc,0 "
                     mQuery = mQuery & "From ictran" & sYearTag & " b "
                     mQuery = mQuery & "left join glmast" & sYearTag & " a on a.brancode=b.brancode and a.vochtype=b.vochtype and a.vochno=b.vochno "
                     mQuery = mQuery & "left join icitems" & sYearTag & " c on c.itemcode=b.itemcode "
                     mQuery = mQuery & "left join icitemctrl" & sYearTag & " d on d.ctrlcode=c.ctrlcode "
                     mQuery = mQuery & "where (b.iscancel Is null Or b.iscancel<=0) "
                     mQuery = mQuery & "And b.brancode=" & m_brancode & " and b.vochtype='" & m_vochtype & "' and b.vochno='" & m_vochno & "' "
-                    mQuery = mQuery & "group by b.brancode,b.vochtype,b.vochno,b.vochdate,d.conscode,a.refno,b.pctrcode,b.pctrdesc "
+                    mQuery = mQuery & "group by b.brancode,b.vochtype,b.vochno,b.vochdate,d.conscode,d.purccode,a.refno,b.pctrcode,b.pctrdesc "
                     mErrMessage = exec_sql(dsnCompType, dsnCompStr, mQuery)
                     If Len(Trim(mErrMessage)) <> 0 Then
                         MsgBox(mErrMessage & " - " & mQuery)
@@ -183,14 +187,14 @@ Module ADGLLink
                     mQuery = mQuery & "iscancel) "
                     mQuery = mQuery & "select b.brancode,b.vochtype,b.vochno,b.vochdate,1,"
                     mQuery = mQuery & "d.purccode,d.conscode,abs(sum(abs(b.costamnt))),abs(sum(abs(b.costamnt))),'" & mremarks & "','" & mremarks & "',"
-                    mQuery = mQuery & "a.refno,b.tranno,b.itemcode,c.itemdesc,b.qty,b.pctrcode,b.pctrdesc,0 "
+                    mQuery = mQuery & "a.refno,0,'','',0,b.pctrcode,b.pctrdesc,0 "
                     mQuery = mQuery & "From ictran" & sYearTag & " b "
                     mQuery = mQuery & "left join glmast" & sYearTag & " a on a.brancode=b.brancode and a.vochtype=b.vochtype and a.vochno=b.vochno "
                     mQuery = mQuery & "left join icitems" & sYearTag & " c on c.itemcode=b.itemcode "
                     mQuery = mQuery & "left join icitemctrl" & sYearTag & " d on d.ctrlcode=c.ctrlcode "
                     mQuery = mQuery & "where (b.iscancel Is null Or b.iscancel<=0) "
                     mQuery = mQuery & "And b.brancode=" & m_brancode & " and b.vochtype='" & m_vochtype & "' and b.vochno='" & m_vochno & "' "
-                    mQuery = mQuery & "group by b.brancode,b.vochtype,b.vochno,b.vochdate,d.conscode,a.refno,b.pctrcode,b.pctrdesc "
+                    mQuery = mQuery & "group by b.brancode,b.vochtype,b.vochno,b.vochdate,d.conscode,d.purccode,a.refno,b.pctrcode,b.pctrdesc "
                     mErrMessage = exec_sql(dsnCompType, dsnCompStr, mQuery)
                     If Len(Trim(mErrMessage)) <> 0 Then
                         MsgBox(mErrMessage & " - " & mQuery)
@@ -220,14 +224,14 @@ Module ADGLLink
                 ' ADJ always debits d.conscode and credits d.purccode, whatever the sign of each
                 ' line. Lines of -5 and 8 post 13.
                 mQuery = mQuery & "d.conscode,d.purccode,sum(abs(b.costamnt)),sum(abs(b.costamnt)),'" & mremarks & "','" & mremarks & "',"
-                mQuery = mQuery & "a.refno,b.tranno,b.itemcode,c.itemdesc,b.qty,b.pctrcode,b.pctrdesc,0 "
+                mQuery = mQuery & "a.refno,0,'','',0,b.pctrcode,b.pctrdesc,0 "
                 mQuery = mQuery & "From ictran" & sYearTag & " b "
                 mQuery = mQuery & "left join glmast" & sYearTag & " a on a.brancode=b.brancode and a.vochtype=b.vochtype and a.vochno=b.vochno "
                 mQuery = mQuery & "left join icitems" & sYearTag & " c on c.itemcode=b.itemcode "
                 mQuery = mQuery & "left join icitemctrl" & sYearTag & " d on d.ctrlcode=c.ctrlcode "
                 mQuery = mQuery & "where (b.iscancel Is null Or b.iscancel<=0) "
                 mQuery = mQuery & "And b.brancode=" & m_brancode & " and b.vochtype='" & m_vochtype & "' and b.vochno='" & m_vochno & "' "
-                mQuery = mQuery & "group by b.brancode,b.vochtype,b.vochno,b.vochdate,d.conscode,a.refno,b.pctrcode,b.pctrdesc "
+                mQuery = mQuery & "group by b.brancode,b.vochtype,b.vochno,b.vochdate,d.conscode,d.purccode,a.refno,b.pctrcode,b.pctrdesc "
                 mErrMessage = exec_sql(dsnCompType, dsnCompStr, mQuery)
                 If Len(Trim(mErrMessage)) <> 0 Then
                     MsgBox(mErrMessage & " - " & mQuery)
@@ -994,7 +998,7 @@ Module ADGLLink
                 mQuery = mQuery & "From HRTran b "
                 mQuery = mQuery & "where (b.iscancel Is null Or b.iscancel<=0) "
                 mQuery = mQuery & "And b.brancode=" & m_brancode & " and b.vochtype='" & m_vochtype & "' and b.vochno='" & m_vochno & "' "
-                mQuery = mQuery & "group by b.brancode,b.vochtype,b.vochno,b.vochdate,b.empcode,b.corrcode,b.remarks,b.cheqno "
+                mQuery = mQuery & "group by b.brancode,b.vochtype,b.vochno,b.vochdate,b.empcode,b.corrcode,b.remarks,b.bremarks,b.cheqno "
                 mErrMessage = exec_sql(dsnCompType, dsnCompStr, mQuery)
                 If Len(Trim(mErrMessage)) <> 0 Then
                     MsgBox(mErrMessage & " - " & mQuery)
@@ -1017,7 +1021,7 @@ Module ADGLLink
                 mQuery = mQuery & "From HRTran b "
                 mQuery = mQuery & "where (b.iscancel Is null Or b.iscancel<=0) "
                 mQuery = mQuery & "And b.brancode=" & m_brancode & " and b.vochtype='" & m_vochtype & "' and b.vochno='" & m_vochno & "' "
-                mQuery = mQuery & "group by b.brancode,b.vochtype,b.vochno,b.vochdate,b.empcode,b.corrcode,b.remarks,b.cheqno "
+                mQuery = mQuery & "group by b.brancode,b.vochtype,b.vochno,b.vochdate,b.empcode,b.corrcode,b.remarks,b.bremarks,b.cheqno "
                 mErrMessage = exec_sql(dsnCompType, dsnCompStr, mQuery)
                 If Len(Trim(mErrMessage)) <> 0 Then
                     MsgBox(mErrMessage & " - " & mQuery)
