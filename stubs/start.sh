@@ -8,6 +8,7 @@ cd "$(dirname "$0")/.."
 dotnet build src -o out/components -v q -nologo
 dotnet build stubs/sqtentry -o out/components -v q -nologo
 dotnet build stubs/host -o out -v q -nologo
+mkdir -p out/parameters
 if ! su postgres -c "psql -tAc \"select 1 from pg_database where datname='oeq_demo'\"" | grep -q 1; then
   su postgres -c "createdb -O oeq oeq_demo"
   cat src/schema.sql stubs/tsql.sql stubs/demo.sql | PGPASSWORD=oeq psql -q -h localhost -U oeq oeq_demo
