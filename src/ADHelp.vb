@@ -21,7 +21,6 @@ Module ADHelp
         Dim dt As DataTable = getdata(dsnCompType, dsnCompStr, mSql, CInt(Val(mBranCode)))
         Using frm As New Form, grid As New DataGridView
             frm.Text = "Select " & mHelpId
-            frm.Name = "HelpShow"
             frm.ClientSize = New System.Drawing.Size(600, 400)
             frm.StartPosition = FormStartPosition.CenterParent
             frm.KeyPreview = True

@@ -8,7 +8,7 @@ Public Class GlLinkTests
     End Sub
 
     ''' <summary>Items I1 and I2 share control C1; I3 has control C2.</summary>
-    Private Sub Voucher(ByVal type As String, ParamArray statements() As String)
+    Private Sub Voucher(ParamArray statements() As String)
         Reset({"insert into icitemctrl values ('C1','PUR1','SAL1','CON1','COM1'),('C2','PUR2','SAL2','CON2','COM2')",
                "insert into icitems values ('I1','Pipe','B','B','C','C1'),('I2','Elbow','B','B','C','C1'),('I3','Valve','B','B','C','C2')",
                "insert into adsetup values (1,'COMMPAY',0)"}.Concat(statements).ToArray())
@@ -32,7 +32,7 @@ Public Class GlLinkTests
 
     <Fact>
     Public Sub TransfersPostPerItemAndARerunLeavesOneSet()
-        Voucher("INT", Head & "(1,'INT','T1','2026-05-01',1,2,'TRF','Branch Two','R1',null,null,0,null,0,null,0,null,0,null,0,null,0,null,0,null,0)",
+        Voucher(Head & "(1,'INT','T1','2026-05-01',1,2,'TRF','Branch Two','R1',null,null,0,null,0,null,0,null,0,null,0,null,0,null,0,null,0)",
                 Lines & "(2,'INT','T1','2026-05-01',1,null,'I1',2,100,100,0,0,0,1,'P'),(2,'INT','T1','2026-05-01',2,null,'I3',1,50,50,0,0,0,1,'P'),(1,'INT','T1','2026-05-01',1,null,'I1',3,30,30,0,0,0,1,'P')")
         Post(2, "INT_ADD", "T1")
         Post(2, "INT_ADD", "T1")
@@ -49,7 +49,7 @@ Public Class GlLinkTests
         For Each c In {({"DSP", "1 CON1>PUR1 50.00/50.00 TO RECORD CONSUMPTION |TO RECORD CONSUMPTION "}),
                        ({"RET", "1 PUR1>CON1 50.00/50.00 TO RECORD CONSUMPTION |TO RECORD CONSUMPTION "}),
                        ({"ADJ", "1 CON1>PUR1 50.00/50.00 TO RECORD ADJUSTMENT |TO RECORD ADJUSTMENT "})}
-            Voucher(c(0), "insert into glmast (brancode,vochtype,vochno,vochdate,refno) values (1,'" & c(0) & "','V1','2026-05-01','R1')",
+            Voucher("insert into glmast (brancode,vochtype,vochno,vochdate,refno) values (1,'" & c(0) & "','V1','2026-05-01','R1')",
                     Lines & "(1,'" & c(0) & "','V1','2026-05-01',1,null,'I1',2,0,0,-30,0,0,1,'P'),(1,'" & c(0) & "','V1','2026-05-01',2,null,'I2',1,0,0,20,0,0,1,'P'),(1,'" & c(0) & "','V1','2026-05-01',3,null,'I3',1,0,0,5,0,0,2,'Q')")
             Post(1, c(0), "V1")
             Assert.Equal(c(1), Links(c(0)).First)
@@ -62,7 +62,7 @@ Public Class GlLinkTests
 
     <Fact>
     Public Sub ImportPostsOneSidedItemRowsAndTheAccountsRows()
-        Voucher("IMP", Head & "(1,'IMP','M1','2026-05-01',null,null,'VEND','Acme','R1',null,null,0,null,0,null,0,null,0,null,0,null,0,null,0,null,0)",
+        Voucher(Head & "(1,'IMP','M1','2026-05-01',null,null,'VEND','Acme','R1',null,null,0,null,0,null,0,null,0,null,0,null,0,null,0,null,0)",
                 Lines & "(1,'IMP','M1','2026-05-01',1,null,'I1',2,90,100,0,0,0,1,'P'),(1,'IMP','M1','2026-05-01',2,'ACCOUNTS','I2',1,7,7,0,0,0,1,'P')",
                 "insert into ictranaccts values (1,'IMP','M1','2026-05-01',5,'ACCOUNTS','FREIGHT',15,0)")
         Post(1, "IMP", "M1")
@@ -73,7 +73,7 @@ Public Class GlLinkTests
     <Fact>
     Public Sub PurchasesAndReturnsPostItemsAndCartage()
         For Each c In {({"PUR", "1 PUR1>VEND 100.00/100.00 Purchased Item: Pipe Vendor: Acme"}), ({"PRT", "1 VEND>PUR1 100.00/100.00 Purchased Returned Item: Pipe Vendor: Acme"})}
-            Voucher(c(0), Head & "(1,'" & c(0) & "','P1','2026-05-01',null,null,'VEND','Acme','R1',null,'CART',12,null,0,null,0,null,0,null,0,null,0,null,0,null,0)",
+            Voucher(Head & "(1,'" & c(0) & "','P1','2026-05-01',null,null,'VEND','Acme','R1',null,'CART',12,null,0,null,0,null,0,null,0,null,0,null,0,null,0)",
                     Lines & "(1,'" & c(0) & "','P1','2026-05-01',1,null,'I1',2,90,100,0,0,0,1,'P'),(1,'" & c(0) & "','P1','2026-05-01',2,null,'I3',1,40,40,0,0,0,1,'P')")
             Post(1, c(0), "P1")
             Post(1, c(0), "P1")
@@ -87,7 +87,7 @@ Public Class GlLinkTests
 
     <Fact>
     Public Sub SalesPostReceivableItemsCommissionChargesCollectionsAndCogs()
-        Voucher("CSL", Head & "(1,'CSL','S1','2026-05-01',null,null,'CUST','Buyer','R1','SPER','CART',1,'COMM2',2,'PLMB',3,'CARD',4,'ADJ',5,'CASH',6,'CHEQ',7,'CRDC',8)",
+        Voucher(Head & "(1,'CSL','S1','2026-05-01',null,null,'CUST','Buyer','R1','SPER','CART',1,'COMM2',2,'PLMB',3,'CARD',4,'ADJ',5,'CASH',6,'CHEQ',7,'CRDC',8)",
                 Lines & "(1,'CSL','S1','2026-05-01',1,null,'I1',2,100,100,-60,110,3,1,'P'),(1,'CSL','S1','2026-05-01',2,null,'I2',1,50,50,40,55,0,1,'P')")
         Post(1, "CSL", "S1")
         Assert.Equal({" CON1>PUR1 100.00/100.00 To Record COGS Customer: Buyer|To Record COGS Customer: Buyer",
@@ -112,7 +112,7 @@ Public Class GlLinkTests
 
     <Fact>
     Public Sub SalesReturnsReverseTheSalesRows()
-        Voucher("SRT", Head & "(1,'SRT','R1','2026-05-01',null,null,'CUST','Buyer','R1','SPER','CART',1,'COMM2',2,'PLMB',3,'CARD',4,'ADJ',-5,'CASH',6,'CHEQ',7,'CRDC',8)",
+        Voucher(Head & "(1,'SRT','R1','2026-05-01',null,null,'CUST','Buyer','R1','SPER','CART',1,'COMM2',2,'PLMB',3,'CARD',4,'ADJ',-5,'CASH',6,'CHEQ',7,'CRDC',8)",
                 Lines & "(1,'SRT','R1','2026-05-01',1,null,'I1',2,100,100,-60,110,3,1,'P'),(1,'SRT','R1','2026-05-01',2,null,'I2',1,50,50,0,55,0,1,'P')")
         Post(1, "SRT", "R1")
         Assert.Equal({"1 PUR1>CON1 60.00/60.00 To Record COGS Item: Pipe Vendor: Buyer|To Record COGS Item: Pipe Vendor: Buyer",
@@ -132,7 +132,7 @@ Public Class GlLinkTests
 
     <Fact>
     Public Sub PayrollVouchersPostPerEmployee()
-        Voucher("HR", "insert into hrtran (brancode,vochtype,vochno,vochdate,empcode,corrcode,advamnt,loanamnt,netpay,remarks,bremarks,cheqno) values " &
+        Voucher("insert into hrtran (brancode,vochtype,vochno,vochdate,empcode,corrcode,advamnt,loanamnt,netpay,remarks,bremarks,cheqno) values " &
                 "(1,'HRADV','H1','2026-05-01','E1','BANK',10,0,0,'adv','bank adv','C9'),(1,'HRADV','H1','2026-05-01','E1','BANK',15,0,0,'adv','bank adv','C9')," &
                 "(1,'HRLOAN','H2','2026-05-01','E2','BANK',0,40,0,'loan','bank loan','C8'),(1,'HRLOAN','H2','2026-05-01','E2','BANK',0,60,0,'loan','bank loan','C8')," &
                 "(1,'HRPRL','H3','2026-05-01','E1',null,0,0,100,'','',''),(1,'HRPRL','H3','2026-05-01','E1',null,0,0,20,'','',''),(1,'HRPRL','H3','2026-05-01','E2',null,0,0,0,'','','')")
@@ -147,7 +147,7 @@ Public Class GlLinkTests
 
     <Fact>
     Public Sub RemoveFlagsTheVoucherAndAFailingStatementStops()
-        Voucher("X", "insert into gltran values (1,'PUR','P1',0),(1,'PUR','P2',0)",
+        Voucher("insert into gltran values (1,'PUR','P1',0),(1,'PUR','P2',0)",
                 "insert into gltranlink (brancode,vochtype,vochno,tranno,iscancel) values (1,'PUR','P1',1,0),(1,'PUR','P1',2,null),(1,'PUR','P2',1,0)")
         RemoveGLLink(1, "PUR", "P1")
         Assert.Equal({"P1 1", "P2 0"}, Rows("select vochno||' '||iscancel as v from gltran order by 1").Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0))))

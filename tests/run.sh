@@ -4,4 +4,4 @@ cd "$(dirname "$0")/.."
 . stubs/pgsetup.sh
 su postgres -c "psql -tAc \"select 1 from pg_database where datname='oeq_test'\"" | grep -q 1 ||
   su postgres -c "createdb -O oeq oeq_test"
-dotnet test tests/OEOutsQuote.Tests.vbproj "$@"
+timeout 1200 dotnet test tests/OEOutsQuote.Tests.vbproj "$@"
