@@ -12,8 +12,8 @@ Module ADGlobal
     Public sFormname As String = "", sFormpara As String = "", sDLLName As String = ""
     Public sAccess As String = "", sLinkDoc As String = ""
     Public sStartupPath As String = "", sComponentPath As String = ""
-    Public mcalcdate As Date = Today
-    Public sDTDefaultFMT As String = "dd/MMM/yyyy", sDtQuery As String = "yyyy-MM-dd"
+    Public mcalcdate As Date
+    Public sDTDefaultFMT As String = "", sDtQuery As String = ""
     Public sReportLimitDays As Integer = 0
     Public sbranlist As String = ""
     Public sDLLNoofErrors As Integer = 0, sDLLErrMessage As String = ""

@@ -13,8 +13,7 @@ Public Class LinkTests
     End Sub
 
     Private Function DoubleClick(ByVal row As Integer) As Form
-        Dim handler = GetType(OEOutsQuote).GetMethod("DataGridView1_CellDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
-        Return Answer(Sub() handler.Invoke(frm, {frm.DataGridView1, New DataGridViewCellEventArgs(3, row)}), AddressOf Dismiss)
+        Return Answer(Sub() CallPrivate(frm, "DataGridView1_CellDoubleClick", frm.DataGridView1, New DataGridViewCellEventArgs(3, row)), AddressOf Dismiss)
     End Function
 
     <Fact>

@@ -85,7 +85,7 @@ Public Class ReportTests
     Public Sub PrintShowsTheReportWithTotalsUnderTheirColumns()
         ShowRows()
         Assert.IsType(Of ShowHTMLRpt)(Answer(Sub() frm.cmdPrnt.PerformClick(), AddressOf Dismiss))
-        Dim html As String = GetType(OEOutsQuote).GetMethod("ConvertToHtmlFile", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(frm, Nothing)
+        Dim html As String = CallPrivate(frm, "ConvertToHtmlFile")
         Assert.Contains("<h1>DEMO CO PRINT</center>", html)
         Assert.Contains("As on Dated : 15/Dec/2026", html)
         Assert.Contains(">10-09-2026</td>", html)
@@ -140,8 +140,7 @@ Public Class ReportTests
         ' F2 opens the item list too; Esc leaves the box as it was.
         Answer(Sub() frm.itemcdfm.Focus(), Sub(f) f.Close())
         frm.itemcdfm.Text = "ZZ"
-        Dim onKey = GetType(OEOutsQuote).GetMethod("itemcdfm_KeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
-        Answer(Sub() onKey.Invoke(frm, {frm.itemcdfm, New KeyEventArgs(Keys.F2)}), Sub(f) f.DialogResult = DialogResult.Cancel)
+        Answer(Sub() CallPrivate(frm, "itemcdfm_KeyDown", frm.itemcdfm, New KeyEventArgs(Keys.F2)), Sub(f) f.DialogResult = DialogResult.Cancel)
         Assert.Equal("ZZ", frm.itemcdfm.Text)
         frm.Close()
     End Sub
@@ -164,12 +163,11 @@ Public Class ReportTests
         frm.MonthNone.PerformClick()
         Assert.Equal(0, frm.MonthList.CheckedItems.Count)
         ' Enter in a text box is taken (it sends Tab); in the grid it is left to the grid.
-        Dim processKey = GetType(OEOutsQuote).GetMethod("ProcessCmdKey", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
         frm.itemcdfm.Focus()
         Dim key = Message.Create(frm.itemcdfm.Handle, &H100, New IntPtr(Keys.Enter), IntPtr.Zero)
-        Assert.True(processKey.Invoke(frm, {key, Keys.Enter}))
+        Assert.True(CallPrivate(frm, "ProcessCmdKey", key, Keys.Enter))
         frm.DataGridView1.Focus()
-        Assert.False(processKey.Invoke(frm, {key, Keys.Enter}))
+        Assert.False(CallPrivate(frm, "ProcessCmdKey", key, Keys.Enter))
         For Each closer As Action In {Sub() frm.cmdExt.PerformClick(), Sub() frm.ExitToolStripMenuItem.PerformClick(), Sub() frm.ExitToolStripMenuItem2.PerformClick()}
             frm.Show()
             closer()

@@ -66,6 +66,10 @@ Module TestDb
     Public Function MessageOf(ByVal box As Form) As String
         Return box.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(box)
     End Function
+    ''' <summary>Calls one of the form's private members, as its events and keys do.</summary>
+    Public Function CallPrivate(ByVal frm As OEOutsQuote, ByVal name As String, ParamArray args() As Object) As Object
+        Return GetType(OEOutsQuote).GetMethod(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(frm, args)
+    End Function
     Public Sub Dismiss(ByVal f As Form)
         f.Close()
     End Sub
