@@ -9,8 +9,11 @@ su postgres -c "psql -tAc \"select 1 from pg_roles where rolname='oeq'\"" | grep
 # A display answers when its socket takes a connection; a socket left by a killed Xvfb does not.
 x_up() { python3 -c "import socket; socket.socket(socket.AF_UNIX).connect('/tmp/.X11-unix/X${1#:}')" 2>/dev/null; }
 if [ -z "${DISPLAY:-}" ] || ! x_up "${DISPLAY%.*}"; then
-  x_up :99 || { rm -f /tmp/.X11-unix/X99 /tmp/.X99-lock; Xvfb :99 -screen 0 1920x1080x24 >/dev/null 2>&1 & }
-  for i in $(seq 50); do x_up :99 && break; sleep 0.2; done
+  if ! x_up :99; then
+    # Started with USR1 ignored, Xvfb sends USR1 to its parent once it takes connections.
+    rm -f /tmp/.X11-unix/X99 /tmp/.X99-lock
+    trap : USR1; (trap '' USR1; exec Xvfb :99 -screen 0 1920x1080x24 >/dev/null 2>&1) & wait $! || :; trap - USR1
+  fi
   export DISPLAY=:99
 fi
 export MONO_IOMAP=all
