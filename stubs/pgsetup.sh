@@ -10,9 +10,10 @@ su postgres -c "psql -tAc \"select 1 from pg_roles where rolname='oeq'\"" | grep
 x_up() { python3 -c "import socket; socket.socket(socket.AF_UNIX).connect('/tmp/.X11-unix/X${1#:}')" 2>/dev/null; }
 if [ -z "${DISPLAY:-}" ] || ! x_up "${DISPLAY%.*}"; then
   if ! x_up :99; then
-    # Started with USR1 ignored, Xvfb sends USR1 to its parent once it takes connections.
+    # Started with USR1 ignored, Xvfb sends USR1 to its parent once it takes connections; the
+    # handler stays, and -noreset keeps the server from resetting (and signalling) as clients leave.
     rm -f /tmp/.X11-unix/X99 /tmp/.X99-lock
-    trap : USR1; (trap '' USR1; exec Xvfb :99 -screen 0 1920x1080x24 >/dev/null 2>&1) & wait $! || :; trap - USR1
+    trap : USR1; (trap '' USR1; exec Xvfb :99 -screen 0 1920x1080x24 -noreset >/dev/null 2>&1) & wait $! || :
   fi
   export DISPLAY=:99
 fi
