@@ -2,6 +2,7 @@
 # PostgreSQL cluster when none is online and makes the login role that the component uses.
 # Sourced by stubs/start.sh and tests/run.sh.
 if ! pg_lsclusters -h 2>/dev/null | grep -q online; then
+  rm -f /var/run/postgresql/.s.PGSQL.*.lock  # left by a killed server; none runs now
   pg_ctlcluster $(pg_lsclusters -h | awk 'NR == 1 {print $1, $2}') start
 fi
 su postgres -c "psql -tAc \"select 1 from pg_roles where rolname='oeq'\"" | grep -q 1 ||
