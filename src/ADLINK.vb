@@ -151,8 +151,9 @@ Public Sub ShowSourceDoc(ByVal m_brancode, ByVal m_vochtype, ByVal m_vochno)
     Dim I As Integer
     For I = 0 To dtMenu.Rows.Count - 1
         ' Only leaf rows (submenu 0) of form type "T" whose formpara equals the voucher type
-        ' qualify. The loop has no Exit For, so every qualifying row is opened in turn.
-        If Val(dtMenu.Rows(I).Item("submenu")) = 0 And dtMenu.Rows(I).Item("formtype") = "T" And dtMenu.Rows(I).Item("formpara") = m_vochtype Then
+        ' qualify; a null formtype or formpara reads as empty. The loop has no Exit For, so every
+        ' qualifying row is opened in turn.
+        If Val(dtMenu.Rows(I).Item("submenu")) = 0 And dtMenu.Rows(I).Item("formtype").ToString = "T" And dtMenu.Rows(I).Item("formpara").ToString = m_vochtype Then
             sAccess = ""
             sMenuid = IIf(IsDBNull(dtMenu.Rows(I).Item("menuid")) = True, "", dtMenu.Rows(I).Item("menuid"))
             sMenudesc = IIf(IsDBNull(dtMenu.Rows(I).Item("menudesc")) = True, "", dtMenu.Rows(I).Item("menudesc"))

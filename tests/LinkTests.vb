@@ -18,7 +18,8 @@ Public Class LinkTests
 
     <Fact>
     Public Sub DoubleClickOpensTheSqtEntryComponentWithTheLink()
-        StartWithQuotation("admin")
+        ' A parent menu row, with no form type or parameter, comes first and is passed over.
+        StartWithQuotation("admin", "insert into admenu (moduleid,menuid,menulevel,menudesc,submenu) values ('OE','OE',1,'Sales',1)")
         Dim screen = DoubleClick(0)
         Assert.Equal("OESQTENTRY", screen.Name)
         Assert.Equal("Sales Quotation", screen.Text)
