@@ -117,7 +117,10 @@ Module ADGlobal
             Dim mAsm As System.Reflection.Assembly = System.Reflection.Assembly.LoadFrom(mFile)
             Dim mInstance As Object = Activator.CreateInstance(mAsm.GetType(mDLLName & ".MainClass", True, True))
             Dim obj As Object = mInstance.callform(mstrPass)
-            If mRetType = "FORM" Then obj.ShowDialog()
+            If mRetType = "FORM" Then
+                obj.ShowDialog()
+                obj.Dispose()
+            End If
         Catch ex As Exception
             sDLLNoofErrors = 1
             sDLLErrMessage = If(ex.InnerException IsNot Nothing, ex.InnerException.Message, ex.Message)

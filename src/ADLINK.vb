@@ -103,6 +103,7 @@ Public Sub ShowSource(ByVal mMenuName As String, ByVal mlinkdoc As String, ByVal
         Dim mInstance As Object = Activator.CreateInstance(mType)
         obj = mInstance.callform(mstrPass)
         obj.Showdialog()
+        obj.Dispose()
         Exit Sub
     Else
         If FrmExist Then
@@ -115,6 +116,7 @@ Public Sub ShowSource(ByVal mMenuName As String, ByVal mlinkdoc As String, ByVal
             Dim frmobj1 As Type = System.Type.GetType(mframe, True, True)
             obj = CType(Activator.CreateInstance(frmobj1), Form)
             obj.Showdialog()
+            obj.Dispose()
             On Error GoTo 0
         End If
     End If
@@ -220,6 +222,7 @@ Public Sub ShowSourceDoc(ByVal m_brancode, ByVal m_vochtype, ByVal m_vochno)
                 Dim frmobj1 As Type = System.Type.GetType(mframe, True, True)
                 obj = CType(Activator.CreateInstance(frmobj1), Form)
                 obj.Showdialog()
+                obj.Dispose()
                 On Error GoTo 0
             End If
         End If

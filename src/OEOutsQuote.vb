@@ -290,6 +290,7 @@ Public Class OEOutsQuote
             With New ShowHTMLRpt
                 .WebBrowser1.DocumentText = strHtml
                 .ShowDialog()
+                .Dispose()
             End With
         End If
     End Sub
