@@ -33,7 +33,7 @@ Public Class OEOutsQuote
         End Select
         Return MyBase.ProcessCmdKey(msg, keyData)
     End Function
-    Private Sub GLTranlist_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
+    Private Sub OEOutsQuote_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         Dim VerNo As String = "", DLLNm As String = Me.GetType.Assembly.GetName.Name
         DLLNm = DLLNm + ".dll"
         ' If the DLL is not found under sComponentPath, the title shows an empty release number.
@@ -294,7 +294,7 @@ Public Class OEOutsQuote
             End With
         End If
     End Sub
-    Private Sub GLTranlist_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+    Private Sub OEOutsQuote_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
         Me.Cursor = Cursors.Default
     End Sub
     Private Sub cmdClose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdExt.Click
@@ -314,7 +314,7 @@ Public Class OEOutsQuote
         End With
         Call ShowSourceDoc(mBranCode, mVochTyp, mVochno)
     End Sub
-    Private Sub CompanyProfileToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CompanyProfileToolStripMenuItem.Click
+    Private Sub ExportToExcelToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ExportToExcelToolStripMenuItem.Click
         If DataGridView1.Rows.Count <= 0 Then
             MsgBox("No Data Exist to Export!")
             Exit Sub

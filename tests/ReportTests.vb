@@ -103,14 +103,14 @@ Public Class ReportTests
 
     <Fact>
     Public Sub ExportWritesTheGridToTheChosenFile()
-        Dim box = Answer(Sub() frm.CompanyProfileToolStripMenuItem.PerformClick(), AddressOf Dismiss)
+        Dim box = Answer(Sub() frm.ExportToExcelToolStripMenuItem.PerformClick(), AddressOf Dismiss)
         Assert.Equal("No Data Exist to Export!", MessageOf(box))
         ShowRows()
         Dim dir = IO.Path.Combine(IO.Path.GetTempPath(), "oeq-export")
         IO.Directory.CreateDirectory(dir)
         Dim file = IO.Path.Combine(dir, "quotes.xls")
         IO.File.Delete(file)
-        Answer(Sub() frm.CompanyProfileToolStripMenuItem.PerformClick(),
+        Answer(Sub() frm.ExportToExcelToolStripMenuItem.PerformClick(),
                Sub(f)
                    Controls(f).OfType(Of ComboBox).First(Function(c) c.Text = "OEOutsQuote.xls").Text = file
                    Controls(f).OfType(Of Button).First(Function(b) b.Text = "Save").PerformClick()
