@@ -43,7 +43,6 @@ Public Sub ShowSource(ByVal mMenuName As String, ByVal mlinkdoc As String, ByVal
         mQuery = mQuery & "and a.menuid = b.menuid and b.userid='" & Replace(sUserId, "'", "''") & "' "
         mQuery = mQuery & "order by a.menuid "
     End If
-    dtMenu = New DataTable
     dtMenu = getdata(dsnCompType, dsnCompStr, mQuery)
     Dim I As Integer
     For I = 0 To dtMenu.Rows.Count - 1
@@ -74,7 +73,6 @@ Public Sub ShowSource(ByVal mMenuName As String, ByVal mlinkdoc As String, ByVal
     ' The link document is set even when no menu row matched.
     sLinkDoc = mlinkdoc
     Dim obj As Object
-    obj = New Object
     mstrPass = ""
     ' Tag-delimited parameter block for the external component. Values are inserted exactly as
     ' held, without escaping.
@@ -107,12 +105,10 @@ Public Sub ShowSource(ByVal mMenuName As String, ByVal mlinkdoc As String, ByVal
         Exit Sub
     Else
         If FrmExist Then
-            Dim mFormname As String
             Dim mframe As String
-            mFormname = sFormname
             ' The form class is looked up as ProductName plus "." plus the form name, ignoring
             ' case. GetType throws when the class is not found.
-            mframe = Application.ProductName & "." & mFormname
+            mframe = Application.ProductName & "." & sFormname
             Dim frmobj1 As Type = System.Type.GetType(mframe, True, True)
             obj = CType(Activator.CreateInstance(frmobj1), Form)
             obj.Showdialog()
@@ -148,7 +144,6 @@ Public Sub ShowSourceDoc(ByVal m_brancode, ByVal m_vochtype, ByVal m_vochno)
         mQuery = mQuery & "and a.menuid = b.menuid and b.userid='" & Replace(sUserId, "'", "''") & "' "
         mQuery = mQuery & "order by a.menuid "
     End If
-    dtMenu = New DataTable
     dtMenu = getdata(dsnCompType, dsnCompStr, mQuery)
     Dim I As Integer
     For I = 0 To dtMenu.Rows.Count - 1
@@ -177,7 +172,6 @@ Public Sub ShowSourceDoc(ByVal m_brancode, ByVal m_vochtype, ByVal m_vochno)
             sAccess = sAccess & "0"
 
             Dim obj As Object
-            obj = New Object
             Dim mstrPass As String
             mstrPass = ""
             mstrPass = mstrPass & "<CTYPE>" & dsnCompType & "</CTYPE>"
@@ -215,10 +209,8 @@ Public Sub ShowSourceDoc(ByVal m_brancode, ByVal m_vochtype, ByVal m_vochno)
                 FrmExist = True
             End If
             If FrmExist Then
-                Dim mFormname As String
                 Dim mframe As String
-                mFormname = sFormname
-                mframe = Application.ProductName & "." & mFormname
+                mframe = Application.ProductName & "." & sFormname
                 Dim frmobj1 As Type = System.Type.GetType(mframe, True, True)
                 obj = CType(Activator.CreateInstance(frmobj1), Form)
                 obj.Showdialog()
