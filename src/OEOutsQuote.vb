@@ -7,7 +7,7 @@ Imports System.IO
 ''' brand, account, salesperson, reference, profit centre and project.
 ''' </summary>
 Public Class OEOutsQuote
-    Private ActiInit As Integer = 0, misErrors As VariantType, mQuery, mErrMessage As String
+    Private ActiInit As Integer = 0, misErrors As Integer, mQuery, mErrMessage As String
     Private AlowAdd, AlowEdt, AlowDel, AlowPrnt As Boolean
     Private dtTable As DataTable
     Private AlowExport, AlowEmail As Boolean
@@ -19,7 +19,7 @@ Public Class OEOutsQuote
         Dim iKeyCode As Keys = msg.WParam.ToInt32
         Select Case iKeyCode
             Case Keys.Enter
-                Dim sControlName As String = Me.ActiveControl.GetType.Name.Trim.ToString.ToUpper
+                Dim sControlName As String = Me.ActiveControl.GetType.Name.ToUpper
                 If sControlName = "TextBox".ToUpper Then
                     SendKeys.Send("{tab}")
                     Return True
@@ -63,13 +63,12 @@ Public Class OEOutsQuote
         calcdate.Value = mcalcdate
         BranchList.Enabled = True
         BranchList.Items.Clear()
-        Dim i As Integer, drrow As DataRow, dtable As DataTable
-        dtable = dtbranches
+        Dim i As Integer
         ' List index i matches row i of dtbranches, because items are added in row order.
         ' SetItemCheckState relies on that.
-        For i = 0 To dtable.Rows.Count - 1
-            BranchList.Items.Add(dtable.Rows(i).Item("brancode") & " - " & dtable.Rows(i).Item("brandesc"))
-            If dtable.Rows(i).Item("brancode") = sBranCode Then
+        For i = 0 To dtbranches.Rows.Count - 1
+            BranchList.Items.Add(dtbranches.Rows(i).Item("brancode") & " - " & dtbranches.Rows(i).Item("brandesc"))
+            If dtbranches.Rows(i).Item("brancode") = sBranCode Then
                 BranchList.SetItemCheckState(i, CheckState.Checked)
             End If
         Next
@@ -112,7 +111,7 @@ Public Class OEOutsQuote
     End Sub
     Private Sub cmdShowReport_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdShowReport.Click
         ' Formatting with sDTDefaultFMT and parsing back keeps only the parts that format shows.
-        mcalcdate = CDate(Format(calcdate.Value, sDTDefaultFMT).ToString)
+        mcalcdate = CDate(Format(calcdate.Value, sDTDefaultFMT))
         On Error Resume Next
         ' The chosen date is written before the limit check below, and a failed write is ignored.
         System.IO.File.WriteAllText(sStartupPath & "\parameters\calcdate.txt", Format(mcalcdate, sDtQuery))
@@ -152,7 +151,6 @@ Public Class OEOutsQuote
             ' "'01','03'". They are compared against format(b.vochdate,'MM').
             MMonthList = MMonthList + "'" + Microsoft.VisualBasic.Left(UCase(isel.ToString), 2) + "'"
         Next
-        Dim ErrMsg As String = ""
         misErrors = Nothing
         If misErrors > 0 Then Exit Sub
         Me.Cursor = Cursors.WaitCursor
@@ -217,8 +215,7 @@ Public Class OEOutsQuote
             mQuery = mQuery & "and (isnull(a.projcode,0) in (" & Val(projcode.Text) & ")) "
         End If
         mQuery = mQuery + "order by b.brancode,b.vochdate,b.vochtype,b.vochno,b.tranno "
-        ' The table returned by getdataseq replaces the newly created one.
-        dtTable = New DataTable("RptTable") : dtTable = getdataseq(dsnCompType, dsnCompStr, mQuery)
+        dtTable = getdataseq(dsnCompType, dsnCompStr, mQuery)
         DataGridView1.DataSource = dtTable.DefaultView()
         With DataGridView1
             .ReadOnly = True
@@ -369,8 +366,6 @@ Public Class OEOutsQuote
         End If
     End Sub
     Private Function ConvertToHtmlFile() As String
-        Dim fileHtml As String = ""
-        Dim strFile, strFld As String
         Dim sb As New System.Text.StringBuilder
         sb.Append("<html xmlns='http://www.w3.org/1999/xhtml'>")
         sb.Append("<head>")
@@ -388,11 +383,6 @@ Public Class OEOutsQuote
         sb.Append("<center><h3>Outstanding Quotations</center></h3>")
         sb.Append("<center><h3>As on Dated : " + Format(calcdate.Value, sDTDefaultFMT) + "</center></h3>")
         sb.Append("<br />")
-        strFile = ""
-        strFile = "ROWID,BRANCODE,VOCHTYPE,VOCHNO,VOCHDATE,PRTYNAME,TRANNO,ITEMCODE,ITEMDESC,BRANDDESC,CATEDESC,"
-        strFile = strFile + "QTY,RATE,AMOUNT,DISCPCT,DISCAMNT,STAXPCT,STAXAMNT,NETAMNT,PCTRCODE,PCTRDESC"
-        strFld = ""
-        strFld = "ROWID,TRANNO,QTY,RATE,AMOUNT,DISCPCT,DISCAMNT,STAXPCT,STAXAMNT,NETAMNT"
         sb.Append("<p class='ex1'>")
         sb.Append("<table width='100%' align='center' border='1px' cellpadding='5' cellspacing='0' ")
         sb.Append("style='border: solid 1px blue; font-size: x-small;'>")
@@ -508,8 +498,7 @@ Public Class OEOutsQuote
         sb.Append("</p>")
         sb.Append("</body>")
         sb.Append("</html>")
-        fileHtml = sb.ToString()
-        Return fileHtml
+        Return sb.ToString()
     End Function
     Private Sub h_spercode_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles h_spercode.Click
         cmdPrnt.Enabled = False
