@@ -9,18 +9,8 @@ Module ADGLLink
     ''' text and its result.
     ''' </summary>
     Dim mQuery As String
-    Dim mstrPass As String
-    Dim mvochtype As String
-    Dim mvochno As String
-    Dim mcliniccode As String
     Dim mErrMessage As String
     Dim mtranno As Integer = 0
-    Dim mconsshare As Double = 0.0
-    Dim mincmamnt As Double = 0.0
-    Dim mshareamnt As Double = 0.0
-    Dim msharecode As String = ""
-    Dim tservchgs As Double = 0.0
-    Dim mincmcode As String = ""
     ''' <summary>
     ''' Cancels a voucher's postings by setting iscancel=1 in gltran and gltranlink. Nothing is
     ''' deleted. gltran is flagged first, so if the gltranlink update fails, gltran stays flagged

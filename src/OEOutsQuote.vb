@@ -7,7 +7,7 @@ Imports System.IO
 ''' brand, account, salesperson, reference, profit centre and project.
 ''' </summary>
 Public Class OEOutsQuote
-    Private ActiInit As Integer = 0, misErrors As Integer, mQuery, mErrMessage As String
+    Private misErrors As Integer, mQuery As String
     Private AlowAdd, AlowEdt, AlowDel, AlowPrnt As Boolean
     Private dtTable As DataTable
     Private AlowExport, AlowEmail As Boolean
